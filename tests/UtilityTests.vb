@@ -20,12 +20,6 @@ Public Class UtilityTests
         Return form.Controls.Find(name, True)(0)
     End Function
 
-    Private Shared Function Stored(app As String) As Object
-        Using key = Registry.CurrentUser.OpenSubKey("Software\ESRI\" & app & "\Common\CodePage")
-            Return If(key Is Nothing, Nothing, key.GetValue("dbfDefault"))
-        End Using
-    End Function
-
     <Fact>
     Public Sub NeitherInstalledFindsNoVersion()
         Using u As New Utility
@@ -77,7 +71,7 @@ Public Class UtilityTests
             Assert.True(Find(u, "OK_button").Enabled)
             Assert.True(Find(u, "Apply_button").Enabled)
             Find(u, "Apply_button").PerformClick()
-            Assert.Equal("SJIS", Stored("Desktop10.7"))
+            Assert.Equal("SJIS", Registry.GetValue("HKEY_CURRENT_USER\Software\ESRI\Desktop10.7\Common\CodePage", "dbfDefault", Nothing))
             Assert.Equal("SJIS (Shift_JIS)", Find(u, "CurrentCode").Text)
             Assert.False(Find(u, "Apply_button").Enabled)
             Assert.True(u.Visible)
@@ -91,7 +85,7 @@ Public Class UtilityTests
             u.Show()
             Find(u, "UTF_Button").Checked = True
             Find(u, "OK_button").PerformClick()
-            Assert.Equal("UTF-8", Stored("Desktop10.7"))
+            Assert.Equal("UTF-8", Registry.GetValue("HKEY_CURRENT_USER\Software\ESRI\Desktop10.7\Common\CodePage", "dbfDefault", Nothing))
             Assert.True(u.IsDisposed)
         End Using
     End Sub
@@ -103,7 +97,7 @@ Public Class UtilityTests
             u.Show()
             Find(u, "SJIS_Button").Checked = True
             Find(u, "Cancel_button").PerformClick()
-            Assert.Null(Stored("Desktop10.7"))
+            Assert.Null(Registry.GetValue("HKEY_CURRENT_USER\Software\ESRI\Desktop10.7\Common\CodePage", "dbfDefault", Nothing))
             Assert.True(u.IsDisposed)
         End Using
     End Sub
@@ -128,7 +122,7 @@ Public Class UtilityTests
             Assert.Equal("SJIS (Shift_JIS)", Find(u, "CurrentCode").Text)
             Find(u, "UTF_Button").Checked = True
             Find(u, "Apply_button").PerformClick()
-            Assert.Equal("UTF-8", Stored("Desktop10.6"))
+            Assert.Equal("UTF-8", Registry.GetValue("HKEY_CURRENT_USER\Software\ESRI\Desktop10.6\Common\CodePage", "dbfDefault", Nothing))
         End Using
     End Sub
 
@@ -140,11 +134,11 @@ Public Class UtilityTests
             Assert.Equal({"ArcGIS Pro"}, CType(Find(u, "AppCombobox"), ComboBox).Items.Cast(Of String)())
             Find(u, "UTF_Button").Checked = True
             Find(u, "Apply_button").PerformClick()
-            Assert.Equal("UTF-8", Stored("ArcGISPro1.0"))
+            Assert.Equal("UTF-8", Registry.GetValue("HKEY_CURRENT_USER\Software\ESRI\ArcGISPro1.0\Common\CodePage", "dbfDefault", Nothing))
             Assert.Equal("UTF-8", Find(u, "CurrentCode").Text)
             Find(u, "SJIS_Button").Checked = True
             Find(u, "OK_button").PerformClick()
-            Assert.Equal("SJIS", Stored("ArcGISPro1.0"))
+            Assert.Equal("SJIS", Registry.GetValue("HKEY_CURRENT_USER\Software\ESRI\ArcGISPro1.0\Common\CodePage", "dbfDefault", Nothing))
         End Using
     End Sub
 End Class
