@@ -81,6 +81,7 @@ Public Class Utility
             Try
                 ' CreateSubKey opens the key for writing and creates it if absent. The value goes
                 ' under HKEY_CURRENT_USER, so only this user's setting changes.
+                If KeyRegArc IsNot Nothing Then KeyRegArc.Close()
                 KeyRegArc = Registry.CurrentUser.CreateSubKey(SubKeyPath)
                 KeyRegArc.SetValue("dbfDefault", CodeValue)
 
@@ -106,6 +107,7 @@ Public Class Utility
                 CodeValue = "SJIS"
             End If
             Try
+                If KeyRegArc IsNot Nothing Then KeyRegArc.Close()
                 KeyRegArc = Registry.CurrentUser.CreateSubKey(SubKeyPath)
                 KeyRegArc.SetValue("dbfDefault", CodeValue)
 
@@ -136,6 +138,7 @@ Public Class Utility
                 CodeValue = "SJIS"
             End If
             Try
+                If KeyRegArc IsNot Nothing Then KeyRegArc.Close()
                 KeyRegArc = Registry.CurrentUser.CreateSubKey(SubKeyPath)
                 KeyRegArc.SetValue("dbfDefault", CodeValue)
                 KeyRegArc.Close()
@@ -153,6 +156,7 @@ Public Class Utility
                 CodeValue = "SJIS"
             End If
             Try
+                If KeyRegArc IsNot Nothing Then KeyRegArc.Close()
                 KeyRegArc = Registry.CurrentUser.CreateSubKey(SubKeyPath)
                 KeyRegArc.SetValue("dbfDefault", CodeValue)
                 KeyRegArc.Close()
@@ -306,6 +310,7 @@ Public Class Utility
                 value = "UTF-8"
                 CurrentCode.Text = value
             End If
+            KeyRegArc.Close()
         ElseIf KeyRegArc Is Nothing Then
             value = "UTF-8"
             CurrentCode.Text = value
