@@ -252,8 +252,7 @@ Public Class Utility
             Case PreVer, PreVer2
                 ArcVersionName = "Desktop" & PreVer
         End Select
-        Dim SubKeyPath As String = "SOFTWARE\Wow6432Node"
-        SubKeyPath = "Software\ESRI\" & ArcVersionName & "\Common\CodePage"
+        Dim SubKeyPath As String = "Software\ESRI\" & ArcVersionName & "\Common\CodePage"
         Dim KeyName As String = "dbfDefault"
         Dim value As String = ""
         Dim KeyRegArc As RegistryKey = Registry.CurrentUser.OpenSubKey(SubKeyPath, False)
