@@ -233,8 +233,6 @@ Public Class Utility
                 Try
                     PRealVersion = ProReg.GetValue(GetValueName)
                     ProReg.Close()
-                    If ProReg Is Nothing Then
-                    End If
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Critical)
                 End Try
