@@ -56,13 +56,13 @@ Public Class Utility
             SearchCurrentCodePro(NowCode)
             SelectApp = "Pro"
         End If
-            ' Unchecking a radio that was checked raises its CheckedChanged, which enables OK and
-            ' Apply. The two Enabled = False lines must stay after these unchecks, or the buttons
-            ' end up enabled with nothing chosen.
-            UTF_Button.Checked = False
-            SJIS_Button.Checked = False
-            OK_button.Enabled = False
-            Apply_button.Enabled = False
+        ' Unchecking a radio that was checked raises its CheckedChanged, which enables OK and
+        ' Apply. The two Enabled = False lines must stay after these unchecks, or the buttons
+        ' end up enabled with nothing chosen.
+        UTF_Button.Checked = False
+        SJIS_Button.Checked = False
+        OK_button.Enabled = False
+        Apply_button.Enabled = False
     End Sub
 
     Private Sub Apply_button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Apply_button.Click
