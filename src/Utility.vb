@@ -251,12 +251,12 @@ Public Class Utility
                 ArcVersionName = "Desktop" & PreVer
         End Select
         Dim SubKeyPath As String = "Software\ESRI\" & ArcVersionName & "\Common\CodePage"
-        Dim KeyName As String = "dbfDefault"
+        Dim GetValueName As String = "dbfDefault"
         Dim value As String = ""
         Dim KeyRegArc As RegistryKey = Registry.CurrentUser.OpenSubKey(SubKeyPath, False)
 
         If KeyRegArc IsNot Nothing Then
-            value = DirectCast(KeyRegArc.GetValue(KeyName), String)
+            value = DirectCast(KeyRegArc.GetValue(GetValueName), String)
             ' Both spellings get the same label. Apply writes "SJIS" and shows this same label.
             If value = "SJIS" Or value = "Shift_JIS" Then
                 CurrentCode.Text = "SJIS (Shift_JIS)"
@@ -291,12 +291,12 @@ Public Class Utility
             ProPath = "ArcGISPro"
         End If
         Dim SubKeyPath As String = "Software\ESRI\" & ProPath & "\Common\CodePage"
-        Dim KeyName As String = "dbfDefault"
+        Dim GetValueName As String = "dbfDefault"
         Dim value As String = ""
         Dim KeyRegArc As RegistryKey = Registry.CurrentUser.OpenSubKey(SubKeyPath)
 
         If KeyRegArc IsNot Nothing Then
-            value = DirectCast(KeyRegArc.GetValue(KeyName), String)
+            value = DirectCast(KeyRegArc.GetValue(GetValueName), String)
             If value = "SJIS" Or value = "Shift_JIS" Then
                 CurrentCode.Text = "SJIS (Shift_JIS)"
             Else
